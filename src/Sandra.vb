@@ -14,7 +14,7 @@ Public Class Sandra
     Dim semaphore As New Semaphore(1, 1)
     Dim TF As String
     Dim title As String = "ಸಾಂದ್ರ|സാന്ദ്ര|सान्द्र|సాంద్ర|સાન્દ્ર|ਸਾਨ੍ਦ੍ਰ|সান্দ্র|ஸாந்த்ர|ସାନ୍ଦ୍ର|Sāndra"
-    Dim ttpTS As String() = title.Split("|", StringSplitOptions.None)
+    Dim ttpTS As String() = title.Split({"|"}, StringSplitOptions.None)
     Dim titleIndex As Short = 0
 
     Delegate Sub SetLabelText_Delegate(ByVal [Label] As Label, ByVal [text] As String)
