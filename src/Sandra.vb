@@ -201,9 +201,9 @@ Public Class Sandra
         ' threadId is 1-based because bgw_DoWork starts each thread with i + 1, so 1 is subtracted
         ' to index the list.
         Dim iA As String = alWavFileList(threadId - 1).ToString()
-        ' LastIndexOf keeps the backslash, so C:\rec\a.wav with TF C:\rec_MP3 gives
+        ' LastIndexOf keeps the platform's separator, so C:\rec\a.wav with TF C:\rec_MP3 gives
         ' C:\rec_MP3\a.wav before the extension is swapped.
-        Dim oA As String = TF + iA.Substring(iA.LastIndexOf("\"))
+        Dim oA As String = TF + iA.Substring(iA.LastIndexOf(IO.Path.DirectorySeparatorChar))
 
         Select Case ConversionIndex
             Case 1

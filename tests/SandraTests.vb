@@ -14,6 +14,7 @@ Public Class SandraTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(folder, True)
+        If Directory.Exists(folder & "_MP3") Then Directory.Delete(folder & "_MP3", True)
     End Sub
 
     Private Function WriteWav(name As String, format As WaveFormat) As String
@@ -46,6 +47,35 @@ Public Class SandraTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' Runs the folder path on the background worker as cmdConvert_Click does after the dialog, and
+    ''' pumps messages meanwhile as the UI thread would. Returns the texts of the error boxes that the
+    ''' workers raised, each closed as soon as it shows (Mono's MessageBox keeps its text in msgbox_text).
+    ''' </summary>
+    Private Function ConvertFolder(threads As Integer) As List(Of String)
+        form.nudParallelProcessing.Value = threads
+        Dim files As ArrayList = PrivateField("alWavFileList")
+        files.AddRange(Directory.GetFiles(folder, "*.wav", SearchOption.TopDirectoryOnly))
+        GetType(Sandra.Sandra).GetField("TF", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, folder & "_MP3")
+        Directory.CreateDirectory(folder & "_MP3")
+        Dim done As New Threading.ManualResetEvent(False)
+        AddHandler form.bgw.RunWorkerCompleted, Sub() done.Set()
+        form.cmdConvert.Enabled = False
+        form.bgw.RunWorkerAsync()
+
+        Dim messages As New List(Of String)
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        While Not done.WaitOne(50)
+            Assert.True(watch.Elapsed.TotalSeconds < 60, "the folder conversion did not finish")
+            Application.DoEvents()
+            For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = "Error").ToList()
+                messages.Add(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+                box.Invoke(New Action(AddressOf box.Close))
+            Next
+        End While
+        Return messages
+    End Function
+
     <Fact>
     Public Sub StartShowsTheControlsAndChoicesClearThePathAndStatus()
         Assert.NotNull(form.Icon)
@@ -74,6 +104,40 @@ Public Class SandraTests
             CallPrivate("ConvertWavTo" & format(0), source, output)
             Assert.Equal(format(2) & ",44100,2", Probe(output))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub FolderConvertsEveryWavIntoTheSiblingFolderWithSeveralThreads()
+        For i As Integer = 1 To 3
+            WriteWav("take" & i & ".wav", New WaveFormat(22050, 16, 1))
+        Next
+        Assert.Empty(ConvertFolder(2))
+
+        For i As Integer = 1 To 3
+            Assert.Equal("mp3,22050,1", Probe(Path.Combine(folder & "_MP3", "take" & i & ".mp3")))
+        Next
+        Assert.Contains("Converted Files: 3/3", form.lblRunningStatus.Text)
+        Assert.EndsWith("Completed", form.lblRunningStatus.Text)
+        Assert.True(form.cmdConvert.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub NonPcmAndEncoderFailuresAreReportedAndTheFolderGoesOn()
+        WriteWav("a-float.wav", WaveFormat.CreateIeeeFloatWaveFormat(22050, 1))
+        WriteWav("b-blocked.wav", New WaveFormat(22050, 16, 1))
+        WriteWav("c-good.wav", New WaveFormat(22050, 16, 1))
+        ' A folder in the way of b's output makes ffmpeg fail to write it.
+        Directory.CreateDirectory(Path.Combine(folder & "_MP3", "b-blocked.mp3"))
+
+        Dim messages As List(Of String) = ConvertFolder(1)
+
+        messages.Sort()
+        Assert.Equal(2, messages.Count)
+        Assert.StartsWith("Error during conversion: ", messages(0))
+        Assert.StartsWith("Unsupported audio format.", messages(1))
+        Assert.False(File.Exists(folder & "_MP3" & Path.DirectorySeparatorChar & "a-float.mp3"))
+        Assert.Equal("mp3,22050,1", Probe(Path.Combine(folder & "_MP3", "c-good.mp3")))
+        Assert.Contains("Converted Files: 3/3", form.lblRunningStatus.Text)
     End Sub
 
     <Fact>
