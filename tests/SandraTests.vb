@@ -135,7 +135,7 @@ Public Class SandraTests
         Assert.Equal(2, messages.Count)
         Assert.StartsWith("Error during conversion: ", messages(0))
         Assert.StartsWith("Unsupported audio format.", messages(1))
-        Assert.False(File.Exists(folder & "_MP3" & Path.DirectorySeparatorChar & "a-float.mp3"))
+        Assert.False(File.Exists(Path.Combine(folder & "_MP3", "a-float.mp3")))
         Assert.Equal("mp3,22050,1", Probe(Path.Combine(folder & "_MP3", "c-good.mp3")))
         Assert.Contains("Converted Files: 3/3", form.lblRunningStatus.Text)
     End Sub
