@@ -37,66 +37,66 @@ Public Class Sandra
 
     ''' <summary>
     ''' Reads a PCM WAV and encodes it through Media Foundation. A non-PCM input shows an error and
-    ''' writes no output, and an encoder failure is reported rather than thrown.
+    ''' writes no output, and a file that can't be read or encoded is reported rather than thrown.
     ''' </summary>
     Private Sub ConvertWavToAac(inputFile As String, outputFile As String)
 
-        Using reader As New WaveFileReader(inputFile)
+        Try
+            Using reader As New WaveFileReader(inputFile)
 
-            ' Ensure the WaveFormat is compatible with AAC (should be PCM)
-            If reader.WaveFormat.Encoding <> WaveFormatEncoding.Pcm Then
-                MessageBox.Show("Unsupported audio format. Please ensure the input file is PCM encoded WAV.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return
-            End If
+                ' Ensure the WaveFormat is compatible with AAC (should be PCM)
+                If reader.WaveFormat.Encoding <> WaveFormatEncoding.Pcm Then
+                    MessageBox.Show("Unsupported audio format. Please ensure the input file is PCM encoded WAV.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Return
+                End If
 
-            ' AAC Encoding
-            Try
-                MediaFoundationEncoder.EncodeToAac(reader, outputFile, reader.WaveFormat.SampleRate)
-            Catch ex As Exception
-                MessageBox.Show("Error during conversion: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            End Try
+                ' AAC Encoding
+                MediaFoundationEncoder.EncodeToAac(reader, outputFile, 192000)
 
-        End Using
+            End Using
+        Catch ex As Exception
+            MessageBox.Show("Error during conversion: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
 
     End Sub
     Private Sub ConvertWavToWMA(inputFile As String, outputFile As String)
 
-        Using reader As New WaveFileReader(inputFile)
+        Try
+            Using reader As New WaveFileReader(inputFile)
 
-            ' Ensure the WaveFormat is compatible with WMA (should be PCM)
-            If reader.WaveFormat.Encoding <> WaveFormatEncoding.Pcm Then
-                MessageBox.Show("Unsupported audio format. Please ensure the input file is PCM encoded WAV.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return
-            End If
+                ' Ensure the WaveFormat is compatible with WMA (should be PCM)
+                If reader.WaveFormat.Encoding <> WaveFormatEncoding.Pcm Then
+                    MessageBox.Show("Unsupported audio format. Please ensure the input file is PCM encoded WAV.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Return
+                End If
 
-            ' WMA Encoding
-            Try
-                MediaFoundationEncoder.EncodeToWma(reader, outputFile, reader.WaveFormat.SampleRate)
-            Catch ex As Exception
-                MessageBox.Show("Error during conversion: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            End Try
+                ' WMA Encoding
+                MediaFoundationEncoder.EncodeToWma(reader, outputFile, 192000)
 
-        End Using
+            End Using
+        Catch ex As Exception
+            MessageBox.Show("Error during conversion: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
 
     End Sub
     Private Sub ConvertWavToMP3(inputFile As String, outputFile As String)
 
-        Using reader As New WaveFileReader(inputFile)
+        Try
+            Using reader As New WaveFileReader(inputFile)
 
-            ' Ensure the WaveFormat is compatible with MP3 (should be PCM)
-            If reader.WaveFormat.Encoding <> WaveFormatEncoding.Pcm Then
-                MessageBox.Show("Unsupported audio format. Please ensure the input file is PCM encoded WAV.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return
-            End If
+                ' Ensure the WaveFormat is compatible with MP3 (should be PCM)
+                If reader.WaveFormat.Encoding <> WaveFormatEncoding.Pcm Then
+                    MessageBox.Show("Unsupported audio format. Please ensure the input file is PCM encoded WAV.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Return
+                End If
 
-            ' MP3 Encoding
-            Try
-                MediaFoundationEncoder.EncodeToMp3(reader, outputFile, reader.WaveFormat.SampleRate)
-            Catch ex As Exception
-                MessageBox.Show("Error during conversion: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            End Try
+                ' MP3 Encoding
+                MediaFoundationEncoder.EncodeToMp3(reader, outputFile, 192000)
 
-        End Using
+            End Using
+        Catch ex As Exception
+            MessageBox.Show("Error during conversion: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
 
     End Sub
     ''' <summary>
@@ -123,13 +123,13 @@ Public Class Sandra
                 Dim outputFile As String = inputFile
                 Select Case ConversionIndex
                     Case 1
-                        outputFile = outputFile.Replace(".wav", ".mp3")
+                        outputFile = Replace(outputFile, ".wav", ".mp3", Compare:=CompareMethod.Text)
                         outputFile = outputFile.Replace(".WAV", ".mp3")
                     Case 2
-                        outputFile = outputFile.Replace(".wav", ".aac")
+                        outputFile = Replace(outputFile, ".wav", ".aac", Compare:=CompareMethod.Text)
                         outputFile = outputFile.Replace(".WAV", ".aac")
                     Case 3
-                        outputFile = outputFile.Replace(".wav", ".wma")
+                        outputFile = Replace(outputFile, ".wav", ".wma", Compare:=CompareMethod.Text)
                         outputFile = outputFile.Replace(".WAV", ".wma")
                 End Select
 
@@ -207,15 +207,15 @@ Public Class Sandra
 
         Select Case ConversionIndex
             Case 1
-                ' Only the exact forms .wav and .WAV are replaced, and every occurrence in the
-                ' path is replaced, not just the extension.
-                oA = oA.Replace(".wav", ".mp3")
+                ' .wav is replaced in any case, and every occurrence in the path is replaced,
+                ' not just the extension.
+                oA = Replace(oA, ".wav", ".mp3", Compare:=CompareMethod.Text)
                 oA = oA.Replace(".WAV", ".mp3")
             Case 2
-                oA = oA.Replace(".wav", ".aac")
+                oA = Replace(oA, ".wav", ".aac", Compare:=CompareMethod.Text)
                 oA = oA.Replace(".WAV", ".aac")
             Case 3
-                oA = oA.Replace(".wav", ".wma")
+                oA = Replace(oA, ".wav", ".wma", Compare:=CompareMethod.Text)
                 oA = oA.Replace(".WAV", ".wma")
         End Select
 

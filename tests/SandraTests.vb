@@ -37,9 +37,9 @@ Public Class SandraTests
         GetType(Sandra.Sandra).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
     End Sub
 
-    ''' <summary>codec_name,sample_rate,channels of the file's first stream, as ffprobe reads them.</summary>
-    Private Shared Function Probe(file As String) As String
-        Dim startInfo As New ProcessStartInfo("ffprobe", "-v error -show_entries stream=codec_name,sample_rate,channels -of csv=p=0 """ & file & """")
+    ''' <summary>The given entries of the file's first stream, as ffprobe reads them.</summary>
+    Private Shared Function Probe(file As String, Optional entries As String = "codec_name,sample_rate,channels") As String
+        Dim startInfo As New ProcessStartInfo("ffprobe", "-v error -show_entries stream=" & entries & " -of csv=p=0 """ & file & """")
         startInfo.UseShellExecute = False
         startInfo.RedirectStandardOutput = True
         Using ffprobe As Process = Process.Start(startInfo)
@@ -97,12 +97,13 @@ Public Class SandraTests
     End Sub
 
     <Fact>
-    Public Sub EachFormatWritesItsCodecWithTheSourceRateAndChannels()
+    Public Sub EachFormatWritesItsCodecWithTheSourceRateAndChannelsAtAFullBitRate()
         Dim source As String = WriteWav("tone.wav", New WaveFormat(44100, 16, 2))
         For Each format As String() In {({"MP3", ".mp3", "mp3"}), ({"Aac", ".aac", "aac"}), ({"WMA", ".wma", "wmav2"})}
             Dim output As String = source.Replace(".wav", format(1))
             CallPrivate("ConvertWavTo" & format(0), source, output)
             Assert.Equal(format(2) & ",44100,2", Probe(output))
+            Assert.InRange(CInt(Probe(output, "bit_rate")), 128000, 200000)
         Next
     End Sub
 
@@ -126,18 +127,21 @@ Public Class SandraTests
         WriteWav("a-float.wav", WaveFormat.CreateIeeeFloatWaveFormat(22050, 1))
         WriteWav("b-blocked.wav", New WaveFormat(22050, 16, 1))
         WriteWav("c-good.wav", New WaveFormat(22050, 16, 1))
+        File.WriteAllText(Path.Combine(folder, "d-corrupt.wav"), "not a wave")
         ' A folder in the way of b's output makes ffmpeg fail to write it.
         Directory.CreateDirectory(Path.Combine(folder & "_MP3", "b-blocked.mp3"))
 
         Dim messages As List(Of String) = ConvertFolder(1)
 
         messages.Sort()
-        Assert.Equal(2, messages.Count)
+        Assert.Equal(3, messages.Count)
+        Assert.Contains("Error during conversion: Not a WAVE file - no RIFF header", messages)
         Assert.StartsWith("Error during conversion: ", messages(0))
-        Assert.StartsWith("Unsupported audio format.", messages(1))
+        Assert.StartsWith("Error during conversion: ", messages(1))
+        Assert.StartsWith("Unsupported audio format.", messages(2))
         Assert.False(File.Exists(Path.Combine(folder & "_MP3", "a-float.mp3")))
         Assert.Equal("mp3,22050,1", Probe(Path.Combine(folder & "_MP3", "c-good.mp3")))
-        Assert.Contains("Converted Files: 3/3", form.lblRunningStatus.Text)
+        Assert.EndsWith("Completed", form.lblRunningStatus.Text)
     End Sub
 
     <Fact>
