@@ -124,13 +124,10 @@ Public Class Sandra
                 Select Case ConversionIndex
                     Case 1
                         outputFile = Replace(outputFile, ".wav", ".mp3", Compare:=CompareMethod.Text)
-                        outputFile = outputFile.Replace(".WAV", ".mp3")
                     Case 2
                         outputFile = Replace(outputFile, ".wav", ".aac", Compare:=CompareMethod.Text)
-                        outputFile = outputFile.Replace(".WAV", ".aac")
                     Case 3
                         outputFile = Replace(outputFile, ".wav", ".wma", Compare:=CompareMethod.Text)
-                        outputFile = outputFile.Replace(".WAV", ".wma")
                 End Select
 
                 Select Case ConversionIndex
@@ -210,13 +207,10 @@ Public Class Sandra
                 ' .wav is replaced in any case, and every occurrence in the path is replaced,
                 ' not just the extension.
                 oA = Replace(oA, ".wav", ".mp3", Compare:=CompareMethod.Text)
-                oA = oA.Replace(".WAV", ".mp3")
             Case 2
                 oA = Replace(oA, ".wav", ".aac", Compare:=CompareMethod.Text)
-                oA = oA.Replace(".WAV", ".aac")
             Case 3
                 oA = Replace(oA, ".wav", ".wma", Compare:=CompareMethod.Text)
-                oA = oA.Replace(".WAV", ".wma")
         End Select
 
         Select Case ConversionIndex
