@@ -4,7 +4,7 @@ Imports NAudio.Wave
 Public Class Sandra
 
     Dim OpenFileDialog1 As New OpenFileDialog
-    Dim systemFolderPath As String = 16
+    Dim systemFolderPath As String = Environment.SpecialFolder.DesktopDirectory
     Dim alWavFileList As New ArrayList()
     Dim TCountRunning As Integer        ' number of active threads
     Dim dt1 As DateTime
@@ -108,7 +108,7 @@ Public Class Sandra
         Dim openFileDialog As New OpenFileDialog()
 
         openFileDialog.Title = "Open File Dialog"
-        openFileDialog.InitialDirectory = 0
+        openFileDialog.InitialDirectory = Environment.SpecialFolder.Desktop
         openFileDialog.Filter = "wav files (*.wav)|*.wav"
         openFileDialog.FilterIndex = 1
         openFileDialog.RestoreDirectory = True
