@@ -7,14 +7,14 @@ Public Class Sandra
     Dim systemFolderPath As String = Environment.SpecialFolder.DesktopDirectory
     Dim alWavFileList As New ArrayList()
     Dim TCountRunning As Integer        ' number of active threads
-    Dim dt1 As DateTime
+    Dim startTime As DateTime
     Dim ConversionIndex As Integer = 1    ' default is 1 for MP3, 2 for AAC and 3 for WMA
     Dim ConvertedFiles As Integer = 0
     Dim MaxThreads As Integer        'maximum number of concurrent threads
     Dim semaphore As New Semaphore(1, 1)
-    Dim TF As String
+    Dim outputFolder As String
     Dim title As String = "ಸಾಂದ್ರ|സാന്ദ്ര|सान्द्र|సాంద్ర|સાન્દ્ર|ਸਾਨ੍ਦ੍ਰ|সান্দ্র|ஸாந்த்ர|ସାନ୍ଦ୍ର|Sāndra"
-    Dim ttpTS As String() = title.Split({"|"}, StringSplitOptions.None)
+    Dim titles As String() = title.Split({"|"}, StringSplitOptions.None)
     Dim titleIndex As Short = 0
 
     Delegate Sub SetLabelText_Delegate(ByVal [Label] As Label, ByVal [text] As String)
@@ -171,18 +171,18 @@ Public Class Sandra
             txtPath.Text = systemFolderPath + "         FileCount: " & alWavFileList.Count
 
             If alWavFileList.Count > 0 Then
-                ' TF is read by every worker, so it must be set before bgw starts.
-                TF = systemFolderPath
+                ' outputFolder is read by every worker, so it must be set before bgw starts.
+                outputFolder = systemFolderPath
                 Select Case ConversionIndex
                     Case 1
-                        TF = TF + "_MP3"
+                        outputFolder = outputFolder + "_MP3"
                     Case 2
-                        TF = TF + "_AAC"
+                        outputFolder = outputFolder + "_AAC"
                     Case 3
-                        TF = TF + "_WMA"
+                        outputFolder = outputFolder + "_WMA"
                 End Select
 
-                Dim di As New System.IO.DirectoryInfo(TF)
+                Dim di As New System.IO.DirectoryInfo(outputFolder)
 
                 If Not di.Exists Then
                     di.Create()
@@ -197,34 +197,34 @@ Public Class Sandra
 
         ' threadId is 1-based because bgw_DoWork starts each thread with i + 1, so 1 is subtracted
         ' to index the list.
-        Dim iA As String = alWavFileList(threadId - 1).ToString()
-        ' LastIndexOf keeps the platform's separator, so C:\rec\a.wav with TF C:\rec_MP3 gives
-        ' C:\rec_MP3\a.wav before the extension is swapped.
-        Dim oA As String = TF + iA.Substring(iA.LastIndexOf(IO.Path.DirectorySeparatorChar))
+        Dim inputFile As String = alWavFileList(threadId - 1).ToString()
+        ' LastIndexOf keeps the platform's separator, so C:\rec\a.wav with outputFolder C:\rec_MP3
+        ' gives C:\rec_MP3\a.wav before the extension is swapped.
+        Dim outputFile As String = outputFolder + inputFile.Substring(inputFile.LastIndexOf(IO.Path.DirectorySeparatorChar))
 
         Select Case ConversionIndex
             Case 1
                 ' .wav is replaced in any case, and every occurrence in the path is replaced,
                 ' not just the extension.
-                oA = Replace(oA, ".wav", ".mp3", Compare:=CompareMethod.Text)
+                outputFile = Replace(outputFile, ".wav", ".mp3", Compare:=CompareMethod.Text)
             Case 2
-                oA = Replace(oA, ".wav", ".aac", Compare:=CompareMethod.Text)
+                outputFile = Replace(outputFile, ".wav", ".aac", Compare:=CompareMethod.Text)
             Case 3
-                oA = Replace(oA, ".wav", ".wma", Compare:=CompareMethod.Text)
+                outputFile = Replace(outputFile, ".wav", ".wma", Compare:=CompareMethod.Text)
         End Select
 
         Select Case ConversionIndex
             Case 1
-                ConvertWavToMP3(iA, oA)
+                ConvertWavToMP3(inputFile, outputFile)
             Case 2
-                ConvertWavToAac(iA, oA)
+                ConvertWavToAac(inputFile, outputFile)
             Case 3
-                ConvertWavToWMA(iA, oA)
+                ConvertWavToWMA(inputFile, outputFile)
         End Select
 
         ' The status is posted before this worker's counters change, so the counts shown lag by
         ' this file.
-        SetLabelText_ThreadSafe(lblRunningStatus, "Running Threads: " + CStr(TCountRunning) + vbCrLf + "Converted Files: " + CStr(ConvertedFiles) + "/" + CStr(alWavFileList.Count) + vbCrLf + "Elapsed time:" + (Now - dt1).ToString())
+        SetLabelText_ThreadSafe(lblRunningStatus, "Running Threads: " + CStr(TCountRunning) + vbCrLf + "Converted Files: " + CStr(ConvertedFiles) + "/" + CStr(alWavFileList.Count) + vbCrLf + "Elapsed time:" + (Now - startTime).ToString())
 
         Try
             ' The semaphore is created with one slot, so it acts as a lock around the counters
@@ -270,7 +270,7 @@ Public Class Sandra
     Private Sub bgw_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgw.RunWorkerCompleted
 
         ' Every started worker has decremented TCountRunning by now, so Running Threads shows 0.
-        SetLabelText_ThreadSafe(lblRunningStatus, "Running Threads: " + CStr(TCountRunning) + vbCrLf + "Converted Files: " + CStr(ConvertedFiles) + "/" + CStr(alWavFileList.Count) + vbCrLf + "Elapsed time:" + (Now - dt1).ToString() + vbCrLf + "Completed")
+        SetLabelText_ThreadSafe(lblRunningStatus, "Running Threads: " + CStr(TCountRunning) + vbCrLf + "Converted Files: " + CStr(ConvertedFiles) + "/" + CStr(alWavFileList.Count) + vbCrLf + "Elapsed time:" + (Now - startTime).ToString() + vbCrLf + "Completed")
         cmdConvert.Enabled = True
 
     End Sub
@@ -317,7 +317,7 @@ Public Class Sandra
             SetFolderPath()
             ' The start time is taken after the dialog closes, so browsing time is excluded from
             ' the elapsed time.
-            dt1 = Now
+            startTime = Now
             If alWavFileList.Count > 0 Then
                 ' The button stays disabled until RunWorkerCompleted, so a second run cannot reuse
                 ' the shared list while workers read it.
@@ -349,9 +349,9 @@ Public Class Sandra
     ''' Each hover shows the next title entry and wraps to the first after the last.
     ''' </summary>
     Private Sub TTPtitleChange(sender As Object, e As EventArgs) Handles cmdConvert.MouseHover, rbAAC.MouseHover, rbMP3.MouseHover, rbWMA.MouseHover, txtPath.MouseHover, lblThreads.MouseHover, rbBrowseFolder.MouseHover, rbBrowseFile.MouseHover
-        ttp.ToolTipTitle = ttpTS(titleIndex)
+        ttp.ToolTipTitle = titles(titleIndex)
         titleIndex += 1
-        If titleIndex = ttpTS.Length Then titleIndex = 0
+        If titleIndex = titles.Length Then titleIndex = 0
     End Sub
     Private Sub lblThreads_Click(sender As Object, e As EventArgs) Handles lblThreads.Click
     End Sub

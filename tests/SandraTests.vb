@@ -56,7 +56,7 @@ Public Class SandraTests
         form.nudParallelProcessing.Value = threads
         Dim files As ArrayList = PrivateField("alWavFileList")
         files.AddRange(Directory.GetFiles(folder, "*.wav", SearchOption.TopDirectoryOnly))
-        GetType(Sandra.Sandra).GetField("TF", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, folder & "_MP3")
+        GetType(Sandra.Sandra).GetField("outputFolder", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, folder & "_MP3")
         Directory.CreateDirectory(folder & "_MP3")
         Dim done As New Threading.ManualResetEvent(False)
         AddHandler form.bgw.RunWorkerCompleted, Sub() done.Set()
